@@ -149,8 +149,8 @@ Module talnotix402
     End Sub
     Function apath() As Object
         Const a1 As Object = "\"
-        ' CodeBase is the full path of the running file, and only its directory is kept here.
-        Dim ax As Object = Path.GetDirectoryName(Reflection.Assembly.GetExecutingAssembly.GetName.CodeBase)
+        ' Location is the full path of the running file, and only its directory is kept here.
+        Dim ax As Object = Path.GetDirectoryName(Reflection.Assembly.GetExecutingAssembly.Location)
         ' A trailing backslash is appended only when it is missing, so callers can add file names
         ' directly. For example, \Program Files\Rotate becomes \Program Files\Rotate\.
         If Mid(ax, Len(ax)) <> "\" Then
