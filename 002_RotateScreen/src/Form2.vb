@@ -4,6 +4,7 @@ Public Class Form2
         'Rotieren des Bildschirms über den Winkel-Sensor
         On Error Resume Next
         initsprache()
+        ShareReg()
         lesen()
         CheckBox1.Checked = s1
         CheckBox2.Checked = c2
