@@ -1,0 +1,81 @@
+Public Class RotateTests
+    Inherits PhoneTest
+
+    ' Starts Rotate.exe from this folder, as the phone does, on a first run of the trial unless
+    ' the test stored a date.
+    Shared Function StartRotate(ParamArray settings() As String) As Process
+        WriteSettings(settings)
+        Return Process.Start(New ProcessStartInfo("mono", """" & Folder & "Rotate.exe""") With {.UseShellExecute = False})
+    End Function
+
+    Sub New()
+        SetTrialCopy(0, Nothing)
+        SetTrialCopy(1, Nothing)
+    End Sub
+
+    <Fact>
+    Sub ScreenFollowsTheTiltUntilRotationIsTurnedOff()
+        Tilt(480, 0, 0)
+        Using rotate = StartRotate("False", "True", "480", "False")
+            Assert.True(WaitUntil(Function() Reported().Contains("screen orientation Angle90")))
+            Tilt(-480, 0, 0)
+            Assert.True(WaitUntil(Function() Reported().Contains("screen orientation Angle270")))
+            Tilt(0, 480, 0)
+            Assert.True(WaitUntil(Function() Reported().Contains("screen orientation Angle0")))
+            Tilt(0, -480, 0)
+            Assert.True(WaitUntil(Function() Reported().Contains("screen orientation Angle180")))
+            WriteSettings("False", "False", "480", "False")
+            Assert.True(rotate.WaitForExit(5000))
+        End Using
+        Assert.Equal({"tray icon shown", "tray icon removed"}, Reported().Where(Function(l) l.StartsWith("tray")))
+    End Sub
+
+    ' Without CIF1: the light is switched through CAM1:.
+    <Theory>
+    <InlineData(Nothing, "CIF1: code -1879039980 value 1", "CIF1: code -1879039980 value 2")>
+    <InlineData("CAM1:", "CAM1: code 1911 value 1", "CAM1: code 1911 value 0")>
+    Sub FaceDownFlashesAndSwitchesOffOnceUntilTurnedBack(lights As String, lightOn As String, lightOff As String)
+        Environment.SetEnvironmentVariable("LIGHT_DEVICES", lights)
+        Dim faceDown = {"camera light " & lightOn, "notification LED 1 On", "notification LED 1 Off", "camera light " & lightOff, "key 0xDF down", "key 0xDF up"}
+        Dim presses = Function() Reported().Count(Function(l) l = "key 0xDF up")
+        Tilt(0, 0, 1000)
+        Using rotate = StartRotate("False", "True", "480", "True")
+            Assert.True(WaitUntil(Function() presses() = 1))
+            Threading.Thread.Sleep(1000)
+            Assert.Equal(faceDown, Reported().Skip(1))
+            Tilt(480, 0, 0)
+            Assert.True(WaitUntil(Function() Reported().Contains("screen orientation Angle90")))
+            Tilt(0, 0, 1000)
+            Assert.True(WaitUntil(Function() presses() = 2))
+            WriteSettings("False", "False", "480", "True")
+            Assert.True(rotate.WaitForExit(5000))
+        End Using
+        Environment.SetEnvironmentVariable("LIGHT_DEVICES", Nothing)
+    End Sub
+
+    <Fact>
+    Sub AnExpiredTrialEndsRotateBeforeTheTrayIcon()
+        SetTrialCopy(0, StoredDate(10))
+        SetTrialCopy(1, StoredDate(10))
+        Using rotate = StartRotate("False", "True", "480", "False")
+            Assert.True(rotate.WaitForExit(10000))
+        End Using
+        Assert.Empty(Reported())
+    End Sub
+
+    <Fact>
+    Sub AFirstRunStoresTheDateInBothCopies()
+        Rotate.shareware.Share = True
+        Assert.Equal(2, Rotate.shareware.ShareReg())
+        Assert.Equal(StoredDate(0), TrialCopy(0))
+        Assert.Equal(StoredDate(0), TrialCopy(1))
+    End Sub
+
+    <Fact>
+    Sub CopiesThatDifferEndTheTrial()
+        SetTrialCopy(0, StoredDate(0))
+        SetTrialCopy(1, StoredDate(1))
+        Rotate.shareware.Share = True
+        Assert.Equal(3, Rotate.shareware.ShareReg())
+    End Sub
+End Class
