@@ -15,6 +15,7 @@ Public MustInherit Class PhoneTest
     Shared ReadOnly TrialRoots As RegistryKey() = {Registry.LocalMachine, Registry.ClassesRoot}
     Protected Shared ReadOnly KeptFiles As String() = {Folder & "settings.ini", "\windows\autostart\rotate.lnk", "\windows\startup\rotate.lnk", "\windows\htcapi.dll", "\windows\htcsensorsdk.dll"}
     ReadOnly trial As Object() = {TrialCopy(0), TrialCopy(1)}
+    ReadOnly trialKeysFound As Boolean() = {TrialKeyFound(0), TrialKeyFound(1)}
     ReadOnly files As Byte()() = KeptFiles.Select(Function(f) If(IO.File.Exists(f), IO.File.ReadAllBytes(f), Nothing)).ToArray()
 
     Sub New()
@@ -26,11 +27,18 @@ Public MustInherit Class PhoneTest
     Public Overridable Sub Dispose() Implements IDisposable.Dispose
         For i = 0 To 1
             SetTrialCopy(i, trial(i))
+            If Not trialKeysFound(i) Then TrialRoots(i).DeleteSubKeyTree(TrialKeys(i))
         Next
         For i = 0 To KeptFiles.Length - 1
             If files(i) Is Nothing Then IO.File.Delete(KeptFiles(i)) Else IO.File.WriteAllBytes(KeptFiles(i), files(i))
         Next
     End Sub
+
+    Shared Function TrialKeyFound(i As Integer) As Boolean
+        Using key = TrialRoots(i).OpenSubKey(TrialKeys(i))
+            Return key IsNot Nothing
+        End Using
+    End Function
 
     Shared Function TrialCopy(i As Integer) As Object
         Using key = TrialRoots(i).OpenSubKey(TrialKeys(i))
