@@ -1,32 +1,39 @@
 Public Class RotateTests
     Inherits PhoneTest
 
+    Dim running As Process
+
     ' Starts Rotate.exe from this folder, as the phone does, on a first run of the trial unless
     ' the test stored a date.
-    Shared Function StartRotate(ParamArray settings() As String) As Process
+    Sub StartRotate(ParamArray settings() As String)
         WriteSettings(settings)
-        Return Process.Start(New ProcessStartInfo("mono", """" & Folder & "Rotate.exe""") With {.UseShellExecute = False})
-    End Function
+        running = Process.Start(New ProcessStartInfo("mono", """" & Folder & "Rotate.exe""") With {.UseShellExecute = False})
+    End Sub
 
     Sub New()
         SetTrialCopy(0, Nothing)
         SetTrialCopy(1, Nothing)
     End Sub
 
+    Public Overrides Sub Dispose()
+        If running IsNot Nothing AndAlso Not running.HasExited Then running.Kill()
+        Environment.SetEnvironmentVariable("LIGHT_DEVICES", Nothing)
+        MyBase.Dispose()
+    End Sub
+
     <Fact>
     Sub ScreenFollowsTheTiltUntilRotationIsTurnedOff()
         Tilt(480, 0, 0)
-        Using rotate = StartRotate("False", "True", "480", "False")
-            Assert.True(WaitUntil(Function() Reported().Contains("screen orientation Angle90")))
-            Tilt(-480, 0, 0)
-            Assert.True(WaitUntil(Function() Reported().Contains("screen orientation Angle270")))
-            Tilt(0, 480, 0)
-            Assert.True(WaitUntil(Function() Reported().Contains("screen orientation Angle0")))
-            Tilt(0, -480, 0)
-            Assert.True(WaitUntil(Function() Reported().Contains("screen orientation Angle180")))
-            WriteSettings("False", "False", "480", "False")
-            Assert.True(rotate.WaitForExit(5000))
-        End Using
+        StartRotate("False", "True", "480", "False")
+        Assert.True(WaitUntil(Function() Reported().Contains("screen orientation Angle90")))
+        Tilt(-480, 0, 0)
+        Assert.True(WaitUntil(Function() Reported().Contains("screen orientation Angle270")))
+        Tilt(0, 480, 0)
+        Assert.True(WaitUntil(Function() Reported().Contains("screen orientation Angle0")))
+        Tilt(0, -480, 0)
+        Assert.True(WaitUntil(Function() Reported().Contains("screen orientation Angle180")))
+        WriteSettings("False", "False", "480", "False")
+        Assert.True(running.WaitForExit(5000))
         Assert.Equal({"tray icon shown", "tray icon removed"}, Reported().Where(Function(l) l.StartsWith("tray")))
     End Sub
 
@@ -39,27 +46,24 @@ Public Class RotateTests
         Dim faceDown = {"camera light " & lightOn, "notification LED 1 On", "notification LED 1 Off", "camera light " & lightOff, "key 0xDF down", "key 0xDF up"}
         Dim presses = Function() Reported().Count(Function(l) l = "key 0xDF up")
         Tilt(0, 0, 1000)
-        Using rotate = StartRotate("False", "True", "480", "True")
-            Assert.True(WaitUntil(Function() presses() = 1))
-            Threading.Thread.Sleep(1000)
-            Assert.Equal(faceDown, Reported().Skip(1))
-            Tilt(480, 0, 0)
-            Assert.True(WaitUntil(Function() Reported().Contains("screen orientation Angle90")))
-            Tilt(0, 0, 1000)
-            Assert.True(WaitUntil(Function() presses() = 2))
-            WriteSettings("False", "False", "480", "True")
-            Assert.True(rotate.WaitForExit(5000))
-        End Using
-        Environment.SetEnvironmentVariable("LIGHT_DEVICES", Nothing)
+        StartRotate("False", "True", "480", "True")
+        Assert.True(WaitUntil(Function() presses() = 1))
+        Threading.Thread.Sleep(1000)
+        Assert.Equal(faceDown, Reported().Skip(1))
+        Tilt(480, 0, 0)
+        Assert.True(WaitUntil(Function() Reported().Contains("screen orientation Angle90")))
+        Tilt(0, 0, 1000)
+        Assert.True(WaitUntil(Function() presses() = 2))
+        WriteSettings("False", "False", "480", "True")
+        Assert.True(running.WaitForExit(5000))
     End Sub
 
     <Fact>
     Sub AnExpiredTrialEndsRotateBeforeTheTrayIcon()
         SetTrialCopy(0, StoredDate(10))
         SetTrialCopy(1, StoredDate(10))
-        Using rotate = StartRotate("False", "True", "480", "False")
-            Assert.True(rotate.WaitForExit(10000))
-        End Using
+        StartRotate("False", "True", "480", "False")
+        Assert.True(running.WaitForExit(10000))
         Assert.Empty(Reported())
     End Sub
 
