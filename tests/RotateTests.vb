@@ -64,6 +64,7 @@ Public Class RotateTests
         SetTrialCopy(1, StoredDate(10))
         StartRotate("False", "True", "480", "False")
         Assert.True(running.WaitForExit(10000))
+        Assert.Equal(0, running.ExitCode)
         Assert.Empty(Reported())
     End Sub
 
