@@ -68,6 +68,9 @@ int CreateProcessW(const char *program, const char *arguments, int process_attri
                    int inherit_handles, int creation_flags, int environment, int directory, int startup_info,
                    int process_information)
 {
-    report("process start %s %s", program, arguments ? arguments : "");
+    if (arguments && *arguments)
+        report("process start %s %s", program, arguments);
+    else
+        report("process start %s", program);
     return 1;
 }

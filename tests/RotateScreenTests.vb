@@ -99,7 +99,7 @@ Public Class RotateScreenTests
             Assert.Equal(rotation, IO.File.Exists(shortcut))
             If rotation Then Assert.Equal(Len(program) + 2 & "#""" & program & """", IO.File.ReadAllLines(shortcut).Single())
         Next
-        Assert.Equal(rotation, Reported().Contains("process start " & program & " "))
+        Assert.Equal(rotation, Reported().Contains("process start " & program))
     End Sub
 
     <Fact>
