@@ -25,8 +25,8 @@ Public MustInherit Class PhoneTest
     End Sub
 
     Public Overridable Sub Dispose() Implements IDisposable.Dispose
+        SetTrial(trial(0), trial(1))
         For i = 0 To 1
-            SetTrialCopy(i, trial(i))
             If Not trialKeysFound(i) Then TrialRoots(i).DeleteSubKeyTree(TrialKeys(i))
         Next
         For i = 0 To KeptFiles.Length - 1
@@ -46,13 +46,17 @@ Public MustInherit Class PhoneTest
         End Using
     End Function
 
-    ' Stores one copy of the trial date, or removes it where value is Nothing. The value is set
-    ' first, so that a removal reaches the file even where this process holds an older view of it.
-    Shared Sub SetTrialCopy(i As Integer, value As Object)
-        Using key = TrialRoots(i).CreateSubKey(TrialKeys(i))
-            key.SetValue("20", If(value, ""))
-            If value Is Nothing Then key.DeleteValue("20")
-        End Using
+    ' Stores the trial's two copies of its date, removing a copy that is Nothing, as before a first
+    ' run. A value is set first, so that a removal reaches the file even where this process holds
+    ' an older view of it.
+    Shared Sub SetTrial(first As Object, second As Object)
+        Dim values = {first, second}
+        For i = 0 To 1
+            Using key = TrialRoots(i).CreateSubKey(TrialKeys(i))
+                key.SetValue("20", If(values(i), ""))
+                If values(i) Is Nothing Then key.DeleteValue("20")
+            End Using
+        Next
     End Sub
 
     Shared Function StoredDate(daysAgo As Integer) As Object

@@ -12,8 +12,7 @@ Public Class RotateScreenTests
 
     ' Each test begins as a first run of the trial, in English, with the sensor lying flat.
     Sub New()
-        SetTrialCopy(0, Nothing)
-        SetTrialCopy(1, Nothing)
+        SetTrial(Nothing, Nothing)
         Environment.SetEnvironmentVariable("LANG", "C.UTF-8")
         Tilt(0, 0, 0)
     End Sub
@@ -126,8 +125,7 @@ Public Class RotateScreenTests
 
     <Fact>
     Sub AnExpiredTrialClosesTheWindow()
-        SetTrialCopy(0, StoredDate(10))
-        SetTrialCopy(1, StoredDate(10))
+        SetTrial(StoredDate(10), StoredDate(10))
         WriteSettings("False", "False", "480", "False")
         CloseNotices()
         Dim stayedOpen = False

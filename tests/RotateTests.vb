@@ -11,8 +11,7 @@ Public Class RotateTests
     End Sub
 
     Sub New()
-        SetTrialCopy(0, Nothing)
-        SetTrialCopy(1, Nothing)
+        SetTrial(Nothing, Nothing)
     End Sub
 
     Public Overrides Sub Dispose()
@@ -60,8 +59,7 @@ Public Class RotateTests
 
     <Fact>
     Sub AnExpiredTrialEndsRotateBeforeTheTrayIcon()
-        SetTrialCopy(0, StoredDate(10))
-        SetTrialCopy(1, StoredDate(10))
+        SetTrial(StoredDate(10), StoredDate(10))
         StartRotate("False", "True", "480", "False")
         Assert.True(running.WaitForExit(10000))
         Assert.Equal(0, running.ExitCode)
@@ -78,8 +76,7 @@ Public Class RotateTests
 
     <Fact>
     Sub CopiesThatDifferEndTheTrial()
-        SetTrialCopy(0, StoredDate(0))
-        SetTrialCopy(1, StoredDate(1))
+        SetTrial(StoredDate(0), StoredDate(1))
         Rotate.shareware.Share = True
         Assert.Equal(3, Rotate.shareware.ShareReg())
     End Sub
