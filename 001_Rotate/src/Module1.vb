@@ -51,7 +51,7 @@ x1:
                 tx = False
                 Microsoft.WindowsCE.Forms.SystemSettings.ScreenOrientation = Microsoft.WindowsCE.Forms.ScreenOrientation.Angle90
             End If
-            If ((((gx >= -30)) And ((gy <= 30))) And (gy < -60)) Then
+            If ((((gx >= -30)) And ((gx <= 30))) And (gy < -60)) Then
                 tx = False
                 Microsoft.WindowsCE.Forms.SystemSettings.ScreenOrientation = Microsoft.WindowsCE.Forms.ScreenOrientation.Angle180
             End If

@@ -195,7 +195,7 @@ Module talnotix402
     ''' </summary>
     Public Class Sound : Inherits Helpers
         Public Sub Play(ByVal strFileName As String)
-            PlaySound(strFileName, _
+            PlaySound(strFileName & vbNullChar, _
             IntPtr.Zero, _
             PlaySoundFlags.SND_FILENAME)
         End Sub

@@ -135,7 +135,7 @@ Public Class Form2
                 tx = False
                 WindowsCE.Forms.SystemSettings.ScreenOrientation = WindowsCE.Forms.ScreenOrientation.Angle90
             End If
-            If (ax >= -30) And (ay <= 30) And (ay < -60) Then
+            If (ax >= -30) And (ax <= 30) And (ay < -60) Then
                 tx = False
                 WindowsCE.Forms.SystemSettings.ScreenOrientation = WindowsCE.Forms.ScreenOrientation.Angle180
             End If
@@ -172,8 +172,13 @@ Public Class Form2
                 Dim sh = Pfad & "sensorsdk.dll"
                 System.IO.File.Copy(ah, a)
                 System.IO.File.Copy(sh, s)
-                If Sprache = 0 Then MsgBox("Der G-Sensor wurde aktiviert.")
-                If Sprache = 1 Then MsgBox("The G-Sensor was enabled now.")
+                If System.IO.File.Exists(a) And System.IO.File.Exists(s) Then
+                    If Sprache = 0 Then MsgBox("Der G-Sensor wurde aktiviert.")
+                    If Sprache = 1 Then MsgBox("The G-Sensor was enabled now.")
+                Else
+                    If Sprache = 0 Then MsgBox("Der G-Sensor konnte nicht aktiviert werden.")
+                    If Sprache = 1 Then MsgBox("The G-Sensor could not be enabled.")
+                End If
             End If
         End If
 
