@@ -14,18 +14,18 @@ Module Module1
 
         Dim notifyIcon1 As OpenNETCF.Windows.Forms.NotifyIcon = New OpenNETCF.Windows.Forms.NotifyIcon()
         notifyIcon1.Text = ""
-        talnotix402.Pfad = apath()
+        common.Pfad = apath()
         Dim a As System.Reflection.Assembly = System.Reflection.Assembly.GetExecutingAssembly()
         Dim image = New System.Drawing.Icon(a.GetManifestResourceStream("Rotate.touchscreen.ico"))
         notifyIcon1.Icon = image
         notifyIcon1.Visible = True
 
-        talnotix402.mouse(0)
+        common.mouse(0)
         Dim sensor As gsensor.SENSORDATA = New gsensor.SENSORDATA
 x1:
         ' The sensor is polled every 250 ms. Settings are re-read on each pass, so edits to
         ' settings.ini take effect without a restart.
-        talnotix402.Sleep(250)
+        common.Sleep(250)
         Call lesen()
         If ShareReg() = 3 Then Exit Sub
         HTCSensorGetDataOutput(hwnd, sensor)

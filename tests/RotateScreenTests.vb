@@ -41,7 +41,7 @@ Public Class RotateScreenTests
     Function Open(ParamArray settings() As String) As Form2
         WriteSettings(settings)
         CloseNotices()
-        Rotate.talnotix402.Power = False
+        Rotate.common.Power = False
         RotateScreen.shareware.Share = True
         form = New Form2
         form.Show()
@@ -93,7 +93,7 @@ Public Class RotateScreenTests
         form.CheckBox3.Checked = True
         form.MenuItem2.PerformClick()
         Assert.Equal({"False", rotation.ToString(), "480", "True"}, Settings())
-        Dim program = Rotate.talnotix402.apath() & "rotate.exe"
+        Dim program = Rotate.common.apath() & "rotate.exe"
         For Each shortcut In KeptFiles.Skip(1).Take(2)
             Assert.Equal(rotation, IO.File.Exists(shortcut))
             If rotation Then Assert.Equal(Len(program) + 2 & "#""" & program & """", IO.File.ReadAllLines(shortcut).Single())

@@ -7,7 +7,7 @@ Imports System.Threading
 ''' <summary>
 ''' Shared helpers: coredll declarations, program path, settings fields and process launching.
 ''' </summary>
-Module talnotix402
+Module common
 
     '***************************************************************************************************************************************
     ' Deklaration der Sendmessage Funktion in Visual Basic.NET für Windows Mobile 5.0/6.0
