@@ -23,13 +23,13 @@ Module candle
 
     Declare Function DeviceIoControl Lib "coredll" (ByVal hDevice As Integer, ByVal dwIoControlCode As Integer, ByRef lpInBuffer As Integer, ByVal nInBufferSize As Integer, ByRef lpOutBuffer As Integer, ByVal nOutBufferSize As Integer, ByRef lpBytesReturned As Integer, ByVal lpOverlapped As Integer) As Integer
     Declare Function CloseHandle Lib "CoreDll.dll" Alias "CloseHandle" (ByVal hEvent As Integer) As Boolean
-    Public cmd1, cmd2, old1, old2, code1, code2, z1
+    Public deviceName, hDevice, code1, code2, z1
 
     Sub ledsamsung(onoff as Boolean)
         On Error Resume Next
-        cmd1 = "CAM1:"
+        deviceName = "CAM1:"
         ' The share mode is 0, so the open fails while another process holds the device.
-        old1 = (CreateFile(cmd1, GENERIC_READ Or GENERIC_WRITE, 0, 0, OPEN_EXISTING, FILE_ATTRIBUTE_NORMAL, 0))
+        hDevice = CreateFile(deviceName, GENERIC_READ Or GENERIC_WRITE, 0, 0, OPEN_EXISTING, FILE_ATTRIBUTE_NORMAL, 0)
 
         ' The same value is passed as both codes, and only code1 reaches DeviceIoControl. On
         ' CAM1:, z1 = 1 means on and 0 means off.
@@ -47,17 +47,17 @@ Module candle
 
         Const p As Integer = 0
         ' The return value is not checked here. The handle is closed whatever the outcome.
-        retWert = DeviceIoControl(old1, code1, z1, Len(z1), p, 0, dw1, 0)
+        retWert = DeviceIoControl(hDevice, code1, z1, Len(z1), p, 0, dw1, 0)
         z1 = Zahl
         code1 = retWert
-        CloseHandle(old1)
+        CloseHandle(hDevice)
     End Sub
     Sub led(onoff as Boolean)
         On Error Resume Next
-        cmd1 = "CIF1:"
-        old1 = (CreateFile(cmd1, GENERIC_READ Or GENERIC_WRITE, 0, 0, OPEN_EXISTING, FILE_ATTRIBUTE_NORMAL, 0))
+        deviceName = "CIF1:"
+        hDevice = CreateFile(deviceName, GENERIC_READ Or GENERIC_WRITE, 0, 0, OPEN_EXISTING, FILE_ATTRIBUTE_NORMAL, 0)
         ' A zero handle hands the request over to ledsamsung.
-        If old1 = 0 Then CloseHandle(old1) : ledsamsung(onoff) : Exit Sub
+        If hDevice = 0 Then CloseHandle(hDevice) : ledsamsung(onoff) : Exit Sub
         code1 = -1879039980
         If onoff Then
             z1 = 1
@@ -72,13 +72,13 @@ Module candle
         Dim dw1 As Integer
 
         Const p As Integer = 0
-        retWert = DeviceIoControl(old1, code1, z1, Len(z1), p, 0, dw1, 0)
+        retWert = DeviceIoControl(hDevice, code1, z1, Len(z1), p, 0, dw1, 0)
 
         z1 = Zahl
         code1 = retWert
         ' DeviceIoControl returns zero on failure, so a request rejected by CIF1: is retried
         ' through CAM1:. The handle is closed before the fallback.
-        If code1 = 0 Then CloseHandle(old1) : ledsamsung(onoff) : Exit Sub
-        CloseHandle(old1)
+        If code1 = 0 Then CloseHandle(hDevice) : ledsamsung(onoff) : Exit Sub
+        CloseHandle(hDevice)
     End Sub
 End Module
