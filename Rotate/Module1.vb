@@ -34,24 +34,24 @@ x1:
         Dim z = sensor.Orientation
         ' t scales the raw tilt to a sine. For example, x = 500 with t = 1000 gives Asin(0.5) = 30
         ' degrees. If x/t falls outside -1..1, Asin returns NaN.
-        Dim gx = FormatNumber(((System.Math.Asin((x / t))) * 180) / Math.PI, 0)
-        Dim gy = FormatNumber(((System.Math.Asin((y / t))) * 180) / Math.PI, 0)
+        Dim gx = FormatNumber(Math.Asin(x / t) * 180 / Math.PI, 0)
+        Dim gy = FormatNumber(Math.Asin(y / t) * 180 / Math.PI, 0)
 
         If c2 = True Then
 
-            If ((((gx >= -30)) And ((gx <= 30))) And (gy > 60)) Then
+            If (gx >= -30) And (gx <= 30) And (gy > 60) Then
                 tx = False
                 Microsoft.WindowsCE.Forms.SystemSettings.ScreenOrientation = Microsoft.WindowsCE.Forms.ScreenOrientation.Angle0
             End If
-            If ((gx <= -60)) And (gy >= -30) Then
+            If (gx <= -60) And (gy >= -30) Then
                 tx = False
                 Microsoft.WindowsCE.Forms.SystemSettings.ScreenOrientation = Microsoft.WindowsCE.Forms.ScreenOrientation.Angle270
             End If
-            If ((gx >= 60)) And (gy > -30) Then
+            If (gx >= 60) And (gy > -30) Then
                 tx = False
                 Microsoft.WindowsCE.Forms.SystemSettings.ScreenOrientation = Microsoft.WindowsCE.Forms.ScreenOrientation.Angle90
             End If
-            If ((((gx >= -30)) And ((gx <= 30))) And (gy < -60)) Then
+            If (gx >= -30) And (gx <= 30) And (gy < -60) Then
                 tx = False
                 Microsoft.WindowsCE.Forms.SystemSettings.ScreenOrientation = Microsoft.WindowsCE.Forms.ScreenOrientation.Angle180
             End If
@@ -78,14 +78,14 @@ x1:
     Sub lesen()
         On Error Resume Next
         Pfad = apath()
-x1:     Dim xpath As Object = (Pfad + "settings.ini")
-        Dim Writer1 As System.IO.StreamReader
-        Writer1 = System.IO.File.OpenText(xpath)
-        s1 = Writer1.ReadLine
-        c2 = Writer1.ReadLine
-        t = (Writer1.ReadLine)
-        c3 = Writer1.ReadLine
-        Writer1.Close()
+        Dim xpath = Pfad + "settings.ini"
+        Dim Reader1 As System.IO.StreamReader
+        Reader1 = System.IO.File.OpenText(xpath)
+        s1 = Reader1.ReadLine
+        c2 = Reader1.ReadLine
+        t = Reader1.ReadLine
+        c3 = Reader1.ReadLine
+        Reader1.Close()
     End Sub
 
 End Module

@@ -60,7 +60,7 @@ Public Class Form2
             Dim d = Pfad & "rotate.exe"
             ' The shortcut text is the path length plus 2 for the quotes, then "#" and the quoted
             ' path. For "\a\rotate.exe" (13 chars) it is 15#"\a\rotate.exe".
-            Dim A = CStr(Len(d) + 2) & "#" & """" & d & """"
+            Dim A = Len(d) + 2 & "#" & """" & d & """"
             putdata = System.IO.File.CreateText(autodest)
             putdata.WriteLine(A)
             putdata.Flush()
@@ -198,7 +198,6 @@ Public Class Form2
         t = gets.ReadLine()
         c3 = gets.ReadLine()
         gets.Close()
-        Dim outs As New System.Drawing.Bitmap(32, 32)
 
     End Sub
 
